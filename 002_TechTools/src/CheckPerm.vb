@@ -143,9 +143,9 @@ Public Class CheckPerm
     Public Property UserName As String
         Set(ByVal value As String)
             _UserName = value
-            Dim sSystemName As String = Nothing
+            Dim sSystemName As String = ""
             Dim sAccountName As String
-            Dim sReferenceDomainName As String = Nothing
+            Dim sReferenceDomainName As String = ""
             Dim lSID As Integer = 0
             Dim lSidName As Integer = 0
             Dim lSidUse As Integer = 0
@@ -163,9 +163,10 @@ Public Class CheckPerm
             ' length the first call reported.
             sAccountName = Space(lSID)
             pSID = Marshal.AllocHGlobal(lSidName)
-            sReferenceDomainName = Nothing
+            sReferenceDomainName = ""
 
-            ' With a null system name, the account is looked up on the local computer.
+            ' With an empty system name, the account is looked up on the local computer. Nothing would
+            ' mean the same, but Mono cannot pass Nothing as a VBByRefStr.
             lSuccess = LookupAccountName(sReferenceDomainName, _UserName, pSID, lSidName, sAccountName, lSID, lSidUse)
 
             ' On failure the exception is raised before pTrustee is built, so HasAccess has no

@@ -5,7 +5,11 @@ Module modCommon
     ''' strings.
     ''' </summary>
     Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-    Declare Auto Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileString" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Boolean
+    ''' <summary>
+    ''' A Nothing key or value is passed as a null pointer (LPTStr), which Mono cannot do for the
+    ''' by-reference strings that Declare uses by default.
+    ''' </summary>
+    Declare Auto Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileString" (ByVal lpAppName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpKeyName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpString As String, ByVal lpFileName As String) As Boolean
 
     Public Function Delfile(ByVal myfile As String) As Boolean
         Try
