@@ -219,6 +219,12 @@ public unsafe class Module1Tests
         Assert.Equal(1, Module1.DeleteAllListItems(listView));
         Assert.Equal(0, Module1.GetListItemCount(listView));
 
+        Assert.Equal(0, Module1.InsertListColumn(listView, 3, (tagLVCOLUMNA*)New<int>(28)));
+        Assert.Equal(1, Module1.SetListColumnWidth(listView, 0, -1));
+        Assert.Equal(0, Module1.SetListColumnWidth(listView, 1, 80));
+        Assert.Equal(0u, Module1.SetListExtendedStyle(listView, 0x20));
+        Assert.Equal(0x20u, Module1.SetListExtendedStyle(listView, 0x1));
+
         CProgressCtrl* progress = (CProgressCtrl*)((nint)wizard + 800);
         Module1.SetProgressRange(progress, 0, 50);
         Assert.Equal(0, Module1.SetProgressPos(progress, 80));
@@ -235,6 +241,16 @@ public unsafe class Module1Tests
         Module1.EndModalState((CWnd*)wizard);
         Assert.False(Module1.Window.Of(Handle(wizard)).Disabled);
         Assert.True(Module1.AfxGetApp() != null);
+        Assert.True(Module1.LoadAppCursor(Module1.AfxGetApp(), 130) == null);
+
+        Assert.True(Module1.GetWindowMenu(control) == null);
+        Module1.Window.Of(Handle(wizard)).Menu = 0x700;
+        Assert.Equal((nint)0x700, (nint)Module1.GetMenuHandle(Module1.GetWindowMenu((CWnd*)wizard)));
+        Module1.Window.Of(Handle(wizard)).Timers.Add(5);
+        Assert.Equal(1, Module1.KillWindowTimer((CWnd*)wizard, 5));
+        Assert.Equal(0, Module1.KillWindowTimer((CWnd*)wizard, 5));
+        Assert.Equal(6, Module1.ShowMessageBox((CWnd*)wizard, Text("Import?"), Text("Import"), 4));
+        Assert.Equal("Import?", Module1.LastMessageBox);
     }
 
     [Fact]

@@ -284,7 +284,6 @@ internal unsafe partial class Module1
     internal static unsafe int bcy(CDialog* self, sbyte* lpszTemplateName, CWnd* pParentWnd)
     {
         Window dialog = Window.Create(pParentWnd == null ? 0 : *(int*)((nint)pParentWnd + 32), 0);
-        dialog.Template = (int)lpszTemplateName;
         *(int*)((nint)self + 32) = dialog.Handle;
         windowObjects[dialog.Handle] = (nint)self;
         return 1;

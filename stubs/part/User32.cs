@@ -35,7 +35,6 @@ internal partial class Module1
         internal int LastKeyDown;
         internal HashSet<uint> Timers = new HashSet<uint>();
         internal nint RuntimeClass;
-        internal int Template;
         internal int WizardStep;
 
         internal static int Focus;
