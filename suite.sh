@@ -43,7 +43,7 @@ build)
 test)
     build
     workstation "$ROOT/.test-workstation"
-    x mono "$PACKAGES/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+    x timeout 900 mono "$PACKAGES/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
         "$ROOT/001_WellaVel/Tests/bin/Debug/net48/WellaVel.Tests.dll" \
         "$ROOT/002_TechTools/Tests/bin/Debug/net48/TechTools.Tests.dll" \
         "$ROOT/003_part/Tests/bin/Debug/net48/Part.Tests.dll" ;;

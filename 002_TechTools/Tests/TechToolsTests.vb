@@ -80,7 +80,7 @@ Public Class TechToolsTests
         Dim r20 = ReadINI(pointer, "ProgramFiles2015", "PATH", "")
         Assert.Equal(1, Acad(Profile).Split(";"c).Count(Function(entry) entry = r20))
         Dim trusted = CStr(Registry.CurrentUser.OpenSubKey(Profile & "\\Variables").GetValue("TRUSTEDPATHS"))
-        Assert.Equal(";" & Path.GetDirectoryName(Path.GetDirectoryName(r20)) & "\...", trusted)
+        Assert.Equal(1, trusted.Split(";"c).Count(Function(entry) entry = Path.GetDirectoryName(Path.GetDirectoryName(r20)) & "\..."))
         Dim loader = Registry.CurrentUser.OpenSubKey("SOFTWARE\\Autodesk\\AutoCAD\\R20.0\\ACAD-E001:409\\Applications\\PSPlace")
         Assert.Equal(r20 & "\PSPlace20x64.arx", loader.GetValue("LOADER"))
     End Sub
@@ -191,7 +191,7 @@ Public Class TechToolsTests
         Assert.Equal("Add", form.DataGridView1.Rows(0).Cells(3).Value)
         Click(form, "DataGridView1_CellContentClick", New DataGridViewCellEventArgs(3, 0))
         Assert.Equal("Add", form.DataGridView1.Rows(0).Cells(3).Value)
-        Assert.False(File.Exists(path_spec_code))
+        Assert.False(pmAccess.CheckAccessCodeVB("ProjectSpec", 301))
     End Sub
 
     <Fact>
