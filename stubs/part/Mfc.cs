@@ -230,40 +230,29 @@ internal unsafe partial class Module1
         bum(self, nIndex, (sbyte*)*(int*)newElement);
     }
 
+    /// <summary>The object kept for a handle, made with the handle at the offset when first asked for.</summary>
+    private static nint FromHandle(Dictionary<int, nint> objects, int handle, uint size, int offset)
+    {
+        if (!objects.TryGetValue(handle, out nint wrapper))
+        {
+            wrapper = (nint)malloc(size);
+            *(int*)(wrapper + offset) = handle;
+            objects[handle] = wrapper;
+        }
+
+        return wrapper;
+    }
+
     /// <summary>CMenu FromHandle.</summary>
     internal static unsafe CMenu* bua(HMENU__* hMenu)
     {
-        if (hMenu == null)
-        {
-            return null;
-        }
-
-        if (!menuObjects.TryGetValue((int)hMenu, out nint menu))
-        {
-            menu = (nint)malloc(8);
-            *(int*)(menu + 4) = (int)hMenu;
-            menuObjects[(int)hMenu] = menu;
-        }
-
-        return (CMenu*)menu;
+        return hMenu == null ? null : (CMenu*)FromHandle(menuObjects, (int)hMenu, 8, 4);
     }
 
     /// <summary>CWnd FromHandle: the attached object, else a temporary one.</summary>
     internal static unsafe CWnd* btf(HWND__* hWnd)
     {
-        if (hWnd == null)
-        {
-            return null;
-        }
-
-        if (!windowObjects.TryGetValue((int)hWnd, out nint window))
-        {
-            window = (nint)malloc(40);
-            *(int*)(window + 32) = (int)hWnd;
-            windowObjects[(int)hWnd] = window;
-        }
-
-        return (CWnd*)window;
+        return hWnd == null ? null : (CWnd*)FromHandle(windowObjects, (int)hWnd, 40, 32);
     }
 
     /// <summary>MessageBox: no one answers here, so the first button of the style is taken.</summary>

@@ -56,6 +56,12 @@ static char **read_lines(const char *file, int *count)
     return lines;
 }
 
+static void free_lines(char **lines, int count)
+{
+    for (int i = 0; i < count; i++) free(lines[i]);
+    free(lines);
+}
+
 static char *trim(char *text)
 {
     while (isspace((unsigned char)*text)) text++;
@@ -113,8 +119,7 @@ int GetPrivateProfileStringA(const char *section, const char *key, const char *d
         memcpy(buffer, value, copied);
         buffer[copied] = '\0';
     }
-    for (int i = 0; i < count; i++) free(lines[i]);
-    free(lines);
+    free_lines(lines, count);
     return copied;
 }
 
@@ -151,8 +156,7 @@ int WritePrivateProfileString(const char *section, const char *key, const char *
     }
     if (section_end < 0 && key && value) fprintf(f, "[%s]\r\n%s=%s\r\n", section, key, value);
     fclose(f);
-    for (int i = 0; i < count; i++) free(lines[i]);
-    free(lines);
+    free_lines(lines, count);
     free(keep);
     return 1;
 }
