@@ -4,8 +4,10 @@
 set -e
 cd "$(dirname "$0")"
 ROOT=$PWD
-# Managed calls take the code's backslash paths; both update hosts go to the server stand-in.
-export MONO_IOMAP=all http_proxy=http://127.0.0.1:8377
+# Managed calls take the code's backslash paths.
+export MONO_IOMAP=all
+# Both update hosts go to the server stand-in; set only for the tests and WellaVel, not for the build's restore.
+PROXY=http://127.0.0.1:8377
 PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 # TechTools' Windows DLLs come from the native stand-in, mapped in a copy of Mono's own config.
 LIB=$ROOT/stubs/win32/libwin32stub.so
@@ -43,6 +45,7 @@ build)
 test)
     build
     workstation "$ROOT/.test-workstation"
+    export http_proxy=$PROXY
     x timeout 900 mono "$PACKAGES/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
         "$ROOT/001_WellaVel/Tests/bin/Debug/net48/WellaVel.Tests.dll" \
         "$ROOT/002_TechTools/Tests/bin/Debug/net48/TechTools.Tests.dll" \
@@ -53,7 +56,7 @@ wellavel)
         mono stubs/UpdateServer/bin/Debug/net48/UpdateServer.exe 8377 "$ROOT/stubs/Installer/bin/Debug/net48/Installer.exe" &
         sleep 1
     fi
-    x mono 001_WellaVel/src/bin/Debug/net48/WellaVel.exe "$2" ;;
+    http_proxy=$PROXY x mono 001_WellaVel/src/bin/Debug/net48/WellaVel.exe "$2" ;;
 techtools)
     build
     workstation "$ROOT/workstation"
