@@ -33,6 +33,8 @@ Public Class TechToolsTests
         Assert.NotNull(form.Icon)
         Assert.EndsWith("Catalogs", form.txtCats.Text)
         Assert.EndsWith("R20", form.txtR20.Text)
+        ' Mono keeps a TextBox's own menu, shown before the Save strip, in a private field.
+        Assert.Null(GetType(Control).GetField("context_menu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form.txtR20))
         Assert.Equal(14, form.DataGridView1.Rows.Count)
         Assert.Equal(If(form.CheckInternet("s3.amazonaws.com", 443), "Successful", "FAILED"), form.Label13.Text)
         form.Close()
@@ -148,6 +150,7 @@ Public Class TechToolsTests
     Public Sub PointersAreSavedToBothFilesAndAnEmptyR20RemovesItsSection()
         Dim saved = File.ReadAllText(pointer)
         Try
+            WritePrivateProfileString("MfgSupportFiles", Nothing, Nothing, pointer)
             Dim form As New frmMain
             form.inipaths()
             form.txtR20.Text = ""
@@ -157,6 +160,7 @@ Public Class TechToolsTests
             again.inipaths()
             Assert.Equal(path_progdata & "\LanleVel\Data\Symbols", again.txtSyms.Text)
             Assert.Equal("/opt/R19", again.txtR19.Text)
+            Assert.Equal(path_progdata & "\LanleVel\Data\MfgSupportFiles", again.txtMFGSupport.Text)
             Assert.Equal("", again.txtR20.Text)
             Assert.Equal("none", ReadINI(pointer, "ProgramFiles2015", "PATH", "none"))
             Assert.Equal(form.txtCats.Text, ReadINI(path_windir & "\PSInstalledPointer.ini", "PSCatalogsInstalledINI", "Path", ""))
@@ -195,9 +199,11 @@ Public Class TechToolsTests
     End Sub
 
     <Fact>
-    Public Sub FileCheckerMarksMissingAndReadOnlyFiles()
+    Public Sub FileCheckerMarksMissingReadOnlyAndUnwritableFiles()
         File.WriteAllText(path_pswin4, "")
         File.SetAttributes(path_pswin4, FileAttributes.ReadOnly)
+        File.WriteAllText(path_print, "")
+        Process.Start("chmod", "000 """ & path_print.Replace("\", "/") & """").WaitForExit()
         File.Delete(path_pmver)
         Dim form As New frmMain
         Try
@@ -210,8 +216,11 @@ Public Class TechToolsTests
             Assert.Equal(Color.Maroon, rows(path_pswin4).DefaultCellStyle.BackColor)
             Assert.Equal({"False", "False"}, {rows(path_pmver).Cells(1).Value, rows(path_pmver).Cells(2).Value})
             Assert.Equal(Color.Maroon, rows(path_pmver).DefaultCellStyle.BackColor)
+            Assert.Equal({"True", "False"}, {rows(path_print).Cells(1).Value, rows(path_print).Cells(2).Value})
+            Assert.Equal(Color.Maroon, rows(path_print).DefaultCellStyle.BackColor)
         Finally
             File.SetAttributes(path_pswin4, FileAttributes.Normal)
+            File.Delete(path_print)
         End Try
     End Sub
 

@@ -129,6 +129,11 @@ Public Class frmMain
         ' thread without Windows Forms throwing its cross-thread exception. The setting is shared
         ' and applies to every control in the process.
         Control.CheckForIllegalCrossThreadCalls = False
+        ' Mono gives every TextBox a ContextMenu of its own and shows it instead of a
+        ' ContextMenuStrip: without it the path boxes show Save. On Windows it is Nothing already.
+        For Each box As TextBox In {txtCats, txtSymCats, txtSyms, txtMFGSupport, txtR20, txtR19, txtR18}
+            box.ContextMenu = Nothing
+        Next
         refreshbtn()
         inipaths()
         ' chkweb runs on the UI thread during Load, so each unreachable host delays the first
@@ -152,7 +157,7 @@ Public Class frmMain
         ' This uses the same section name as the catalogs pointer but reads it from the symbols
         ' pointer file.
         mysympath = ReadINI(myipath, "PSCatalogsInstalledINI", "PATH", path_progdata + "\LanleVel\Data\Catalogs")
-        myspath = ReadINI(myipath, "MfgSupportFiles", "PATH", path_progdata + "\LanleVel\Data\MfgSupportFolders")
+        myspath = ReadINI(myipath, "MfgSupportFiles", "PATH", path_progdata + "\LanleVel\Data\MfgSupportFiles")
         Dim mysympath2 As String = ReadINI(myipath, "SyladsSymbols", "PATH", path_progdata + "\LanleVel\Data\Symbols")
         myvirt2015 = ReadINI(myipath, "ProgramFiles2015", "PATH", "")
         myvirt2010 = ReadINI(myipath, "ProgramFiles2010", "PATH", "")
@@ -431,7 +436,7 @@ Public Class frmMain
                 .AccessMask = FileAccessType.FILE_GENERIC_WRITE
                 .Path = myfile
             End With
-            If permissions.HasAccess = True Then Return True
+            If permissions.HasAccess = False Then Return False
         Catch ex As Exception
             Return False
         End Try
