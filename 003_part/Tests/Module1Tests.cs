@@ -156,6 +156,12 @@ public unsafe class Module1Tests
         ATL.CComVariant* variantCopy = Module1.CopyComVariant(New<ATL.CComVariant>(16), (ATL.CComVariant*)variant);
         Assert.Equal(8, *(ushort*)variantCopy);
         Assert.NotEqual(*(int*)source, *(int*)((nint)variantCopy + 8));
+        // A BSTR variant may hold a null BSTR; a variant copied onto itself keeps its BSTR.
+        ushort* nullBstr = New<ushort>(16);
+        nullBstr[0] = 8;
+        Assert.Equal(0, Module1.CopyVariant((ATL.CComVariant*)nullBstr, (tagVARIANT*)variantCopy));
+        Assert.Equal(0, Module1.CopyVariant((ATL.CComVariant*)nullBstr, (tagVARIANT*)nullBstr));
+        Assert.Equal((sbyte)'d', ((sbyte*)*(int*)(nullBstr + 4))[4]);
 
         variant[0] = 99;
         Assert.Throws<COMException>(() => Module1.CopyComVariant(variantCopy, (ATL.CComVariant*)variant));
@@ -208,6 +214,10 @@ public unsafe class Module1Tests
         Assert.Equal(1, Module1.GetListBoxCount(list));
         Module1.ResetListBoxContent(list);
         Assert.Equal(0, Module1.GetListBoxCount(list));
+        // A control with no window yet keeps nothing and answers 0.
+        CListBox* unbound = New<CListBox>(84);
+        Module1.AddListBoxString(unbound, Text("lost"));
+        Assert.Equal(0, Module1.GetListBoxCount(unbound));
 
         CButton* button = (CButton*)((nint)wizard + 3200);
         Module1.SetButtonCheck(button, 1);
@@ -311,12 +321,14 @@ public unsafe class Module1Tests
     public void ImportExportTextCheckStateAndLeadingDollar()
     {
         CImportExport* wizard = Wizard();
-        Assert.Equal(1, Module1.OnReceiveText(wizard, (uint)Text("$12"), 0));
+        Assert.Equal(1, Module1.OnReceiveText(wizard, (uint)Text("$\u00A312"), 0));
         ATL.bo* text = (ATL.bo*)((nint)wizard + 612);
         Module1.TrimLeadingDollar(wizard, text);
-        Assert.Equal("12", Read((void*)*(int*)text));
+        // The ANSI byte of the pound sign (0xA3) stays as it is.
+        Assert.Equal(0xA3, *(byte*)*(int*)text);
+        Assert.Equal("12", Read((void*)(*(int*)text + 1)));
         Module1.TrimLeadingDollar(wizard, text);
-        Assert.Equal("12", Read((void*)*(int*)text));
+        Assert.Equal(0xA3, *(byte*)*(int*)text);
         Module1.brj(text);
         Module1.TrimLeadingDollar(wizard, text);
 
@@ -366,6 +378,12 @@ public unsafe class Module1Tests
         Module1.DestroyDispatchDriver(copy);
         Assert.Equal(0, *(int*)copy);
         Assert.Equal(1, Module1.DispatchReferences[0x5150]);
+        // A driver that no copy made is released too.
+        int* attached = New<int>(8);
+        attached[0] = 0x6160;
+        attached[1] = 1;
+        Module1.DestroyDispatchDriver((COleDispatchDriver*)attached);
+        Assert.Equal(0, attached[0]);
     }
 
     [Fact]

@@ -1,6 +1,7 @@
 // Stand-in for the MFC and ATL library functions, and the compiled members under short names, that
 // Module1 calls (MFC is not here). Objects are read at the offsets Module1 uses: a window's handle
 // at 32, a CMenu's at 4; a CString (bo) is one int pointing at ANSI text, 0 when empty.
+// ANSI text keeps its bytes: each byte is one character (Latin-1) both ways.
 using System;
 using System.Collections.Generic;
 using System.Runtime.InteropServices;
@@ -15,6 +16,7 @@ internal unsafe partial class Module1
     internal static string LastMessageBox;
     private static AFX_MSGMAP* importExportMessageMap;
     private static void* checkListBoxClass;
+    private static readonly System.Text.Encoding Ansi = System.Text.Encoding.GetEncoding(28591);
 
     internal static void AfxThrowMemoryException()
     {
@@ -60,8 +62,24 @@ internal unsafe partial class Module1
 
     internal static unsafe int _atexit_m(delegate*<void> function)
     {
+        if (ExitHandlers.Count == 0)
+        {
+            AppDomain.CurrentDomain.ProcessExit += RunExitHandlers;
+        }
+
         ExitHandlers.Add((nint)function);
         return 0;
+    }
+
+    /// <summary>The registered handlers run once as the process exits, the last registered first.</summary>
+    private static unsafe void RunExitHandlers(object sender, EventArgs e)
+    {
+        for (int i = ExitHandlers.Count - 1; i >= 0; i--)
+        {
+            ((delegate*<void>)ExitHandlers[i])();
+        }
+
+        ExitHandlers.Clear();
     }
 
     /// <summary>The exit handler: nothing of the program's is held here to release.</summary>
@@ -119,7 +137,18 @@ internal unsafe partial class Module1
 
     private static unsafe string GetString(ATL.eb* value)
     {
-        return *(int*)value == 0 ? "" : new string((sbyte*)*(int*)value);
+        return *(int*)value == 0 ? "" : AnsiString((sbyte*)*(int*)value);
+    }
+
+    private static unsafe string AnsiString(sbyte* text)
+    {
+        int length = 0;
+        while (text[length] != 0)
+        {
+            length++;
+        }
+
+        return new string(text, 0, length, Ansi);
     }
 
     private static unsafe void SetString(ATL.bo* value, string text)
@@ -127,7 +156,7 @@ internal unsafe partial class Module1
         brj(value);
         if (text.Length > 0)
         {
-            byte[] bytes = System.Text.Encoding.Default.GetBytes(text);
+            byte[] bytes = Ansi.GetBytes(text);
             byte* copy = (byte*)malloc((uint)bytes.Length + 1);
             Marshal.Copy(bytes, 0, (IntPtr)copy, bytes.Length);
             copy[bytes.Length] = 0;
@@ -145,7 +174,7 @@ internal unsafe partial class Module1
     /// <summary>CString assignment from text.</summary>
     internal static unsafe void brl(ATL.bo* value, uint lpsz)
     {
-        SetString(value, lpsz == 0 ? "" : new string((sbyte*)lpsz));
+        SetString(value, lpsz == 0 ? "" : AnsiString((sbyte*)lpsz));
     }
 
     /// <summary>CString IsEmpty.</summary>
@@ -294,7 +323,7 @@ internal unsafe partial class Module1
     internal static unsafe void bsz(COleDispatchDriver* self)
     {
         int dispatch = *(int*)self;
-        if (dispatch != 0 && *(int*)((nint)self + 4) != 0)
+        if (dispatch != 0 && *(int*)((nint)self + 4) != 0 && DispatchReferences.ContainsKey(dispatch))
         {
             DispatchReferences[dispatch]--;
         }

@@ -142,7 +142,7 @@ internal partial class Module1
         *(ushort*)pvarg = 0;
     }
 
-    /// <summary>Clears the destination, then copies; a BSTR (type 8) is duplicated.</summary>
+    /// <summary>Clears the destination, then copies; a BSTR (type 8) is duplicated. A self-copy is left alone.</summary>
     internal static unsafe int VariantCopy(tagVARIANT* dest, tagVARIANT* src)
     {
         ushort type = *(ushort*)src;
@@ -152,7 +152,12 @@ internal partial class Module1
             return unchecked((int)0x80020008);
         }
 
-        if (*(ushort*)dest == 8)
+        if (dest == src)
+        {
+            return 0;
+        }
+
+        if (*(ushort*)dest == 8 && *(int*)((nint)dest + 8) != 0)
         {
             free((byte*)*(int*)((nint)dest + 8) - 4);
         }

@@ -1,7 +1,6 @@
 // Stand-in for the user32 window functions that Module1 calls (Windows is not here). Each window
 // handle keeps a small state, so that each message answers from what earlier messages did.
 using System.Collections.Generic;
-using System.Runtime.InteropServices;
 
 internal partial class Module1
 {
@@ -80,7 +79,7 @@ internal partial class Module1
 
     private static unsafe string Text(int lpsz)
     {
-        return Marshal.PtrToStringAnsi((System.IntPtr)lpsz);
+        return lpsz == 0 ? null : AnsiString((sbyte*)lpsz);
     }
 
     private static int FindItem(Window window, int startAfter, string text, bool exact)
@@ -102,6 +101,11 @@ internal partial class Module1
 
     internal static unsafe int SendMessageA(HWND__* hWnd, uint Msg, uint wParam, int lParam)
     {
+        if (hWnd == null)
+        {
+            return 0;
+        }
+
         Window window = Window.Of((int)hWnd);
         List<Item> items = window.Items;
         int index = (int)wParam;
