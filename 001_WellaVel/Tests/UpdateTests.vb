@@ -90,6 +90,6 @@ Public Class UpdateTests
     Public Sub AnInstallerThatCannotBeStartedIsReported()
         Form1.progname = "ProjectSpec"
         Form1.progfile = "/ProjectSpec/Missing.exe"
-        Assert.Equal("Error installing ProjectSpec.", Capture(Sub() Call New Form1().client_DownloadFileCompleted(Nothing, Nothing)))
+        Assert.Equal("Error installing ProjectSpec.", Capture(Sub() Call New Form1().client_DownloadFileCompleted(Nothing, New ComponentModel.AsyncCompletedEventArgs(Nothing, False, Nothing))))
     End Sub
 End Class

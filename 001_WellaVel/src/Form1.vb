@@ -20,6 +20,8 @@ Public Class Form1
             Dim stream As System.IO.Stream = response.GetResponseStream()
             Dim reader As System.IO.StreamReader = New System.IO.StreamReader(stream)
             Dim responseFromServer As String = reader.ReadToEnd
+            reader.Close()
+            response.Close()
             Dim inputString As String = responseFromServer
             Dim inputStrings() As String = Nothing
             Dim single_char As Char = ","c
@@ -100,6 +102,8 @@ Public Class Form1
         Me.ProgressBar1.Style = ProgressBarStyle.Marquee
         Me.ProgressBar1.MarqueeAnimationSpeed = 50
         Try
+            ' A failed download leaves no whole installer to start.
+            If e.Error IsNot Nothing Then Throw e.Error
             Me.Text = "Updating " & progname
             System.Windows.Forms.Application.DoEvents()
             Dim filename As String
