@@ -68,6 +68,7 @@ Public Class TechToolsTests
         Dim form As New frmMain
         form.refreshbtn()
         Assert.True(form.btnDelRSA.Enabled)
+        Assert.True(form.btnVirtStore.Enabled)
         Click(form, "btnDelRSA_Click")
         Assert.False(Directory.Exists(path_rsa))
         Click(form, "RefreshToolStripMenuItem_Click")
@@ -85,6 +86,17 @@ Public Class TechToolsTests
         Assert.Equal(1, trusted.Split(";"c).Count(Function(entry) entry = Path.GetDirectoryName(Path.GetDirectoryName(r20)) & "\..."))
         Dim loader = Registry.CurrentUser.OpenSubKey("SOFTWARE\\Autodesk\\AutoCAD\\R20.0\\ACAD-E001:409\\Applications\\PSPlace")
         Assert.Equal(r20 & "\PSPlace20x64.arx", loader.GetValue("LOADER"))
+
+        ' With only R20 installed the pointer names no 2013 folder: the error is shown and 1 returned.
+        Dim saved = File.ReadAllText(pointer)
+        Dim result = 0
+        Try
+            WritePrivateProfileString("ProgramFiles2013", Nothing, Nothing, pointer)
+            Assert.Contains("ArgumentException", Capture(Sub() result = cls_ACADPath.AddSearchPath()))
+            Assert.Equal(1, result)
+        Finally
+            File.WriteAllText(pointer, saved)
+        End Try
     End Sub
 
     <Fact>
@@ -95,6 +107,39 @@ Public Class TechToolsTests
         cls_ACADPath.Detect()
         Assert.True(cls_ACADPath.R20 And cls_ACADPath.R19)
         Assert.False(cls_ACADPath.R18)
+
+        ' Installed in one Program Files tree only: the other adds no folders.
+        Dim x86 = "C:\Program Files (x86)\LanleVel", result = 1
+        Registry.CurrentUser.OpenSubKey(Profile & "\\General", True).SetValue("ACAD", "")
+        Directory.Move(x86, x86 & " away")
+        Try
+            Assert.Null(Capture(Sub() result = cls_ACADPath.AddPanelPath()))
+        Finally
+            Directory.Move(x86 & " away", x86)
+        End Try
+        Assert.Equal(0, result)
+        Assert.Matches("Teknion Toolpak[\\/]R20;", Acad(Profile))
+    End Sub
+
+    <Fact>
+    Public Sub ReleasesAndProfilesWithoutTheirUserKeysArePassedOver()
+        ' R20.0's second product was never started, so it has no profiles; a second R19.1 profile has
+        ' no General key; R20.0's profile has no ACAD value yet.
+        Dim product = "SOFTWARE\\Autodesk\\AutoCAD\\R20.0\\ACAD-E004:409"
+        Dim bare = Profile.Replace("R20.0\\ACAD-E001", "R19.1\\ACAD-D001").Replace("<<Unnamed Profile>>", "Bare")
+        Registry.LocalMachine.CreateSubKey(product).Close()
+        Registry.CurrentUser.CreateSubKey(bare & "\\Variables").Close()
+        Registry.CurrentUser.OpenSubKey(Profile & "\\General", True).DeleteValue("ACAD", False)
+        Dim results As Integer() = Nothing
+        Try
+            Assert.Null(Capture(Sub() results = {cls_ACADPath.AddPanelPath(), cls_ACADPath.AddSearchPath(), cls_ACADPath.Detect()}))
+            Assert.Equal({0, 0, 0}, results)
+            Assert.True(cls_ACADPath.R20 And cls_ACADPath.R19)
+            Assert.Matches("Teknion Toolpak[\\/]R20;", Acad(Profile))
+        Finally
+            Registry.LocalMachine.DeleteSubKeyTree(product)
+            Registry.CurrentUser.DeleteSubKeyTree(bare)
+        End Try
     End Sub
 
     <Fact>
@@ -238,6 +283,21 @@ Public Class TechToolsTests
             Assert.Contains(Directory.GetFiles(Directory.GetDirectories(path_cadcat)(0))(0), rows.Keys)
         Finally
             File.SetAttributes(readOnlyFile, FileAttributes.Normal)
+        End Try
+
+        ' A scan that fails on a missing folder shows its error, not its partial table.
+        Dim saved = path_syms
+        path_syms &= " missing"
+        Dim failed As New frmMain
+        Try
+            Dim shown = Capture(Sub()
+                                    failed.BackgroundWorker1.RunWorkerAsync()
+                                    WaitFor(Function() Not failed.BackgroundWorker1.IsBusy, 30)
+                                End Sub)
+            Assert.Contains(path_syms, shown)
+            Assert.Null(failed.DataGridView3.DataSource)
+        Finally
+            path_syms = saved
         End Try
     End Sub
 End Class

@@ -53,10 +53,10 @@ Public Class CheckPerm
     End Enum
 
     ''' <summary>
-    ''' The field order and Pack:=4 must match the native TRUSTEE layout that BuildTrusteeWithSid
-    ''' writes into.
+    ''' The field order and the default packing must match the native TRUSTEE layout that
+    ''' BuildTrusteeWithSid writes into: 20 bytes in a 32-bit process, 32 in a 64-bit one.
     ''' </summary>
-    <StructLayout(LayoutKind.Sequential, Pack:=4, CharSet:=CharSet.Auto)>
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
     Private Structure TRUSTEE
         Public pMultipleTrustee As IntPtr
         Public MultipleTrusteeOperation As Integer
@@ -154,6 +154,11 @@ Public Class CheckPerm
             Dim lLastError As Integer = 0
             Dim oTrustee As New TRUSTEE
 
+            ' The buffers of an earlier name are freed before the new ones are made.
+            Marshal.FreeHGlobal(pSID)
+            Marshal.FreeHGlobal(pTrustee)
+            pSID = IntPtr.Zero
+            pTrustee = IntPtr.Zero
 
             ' The first call passes no SID buffer, so it fails but writes the SID byte size into
             ' lSidName and the domain-name length into lSID.
@@ -309,11 +314,11 @@ Public Class CheckPerm
         End If
 
         ' Cleanup unmanaged resources
-        If Not pSID.ToInt32 = 0 Then
+        If Not pSID = IntPtr.Zero Then
             Marshal.FreeHGlobal(pSID)
         End If
 
-        If Not pTrustee.ToInt32 = 0 Then
+        If Not pTrustee = IntPtr.Zero Then
             Marshal.FreeHGlobal(pTrustee)
         End If
 

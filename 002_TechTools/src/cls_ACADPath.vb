@@ -23,15 +23,15 @@ Public Class cls_ACADPath
         Try
 
             getreglist()
-            Dim dirs1 = System.IO.Directory.GetDirectories("C:\Program Files\LanleVel")
+            Dim dirs1 = If(System.IO.Directory.Exists("C:\Program Files\LanleVel"), System.IO.Directory.GetDirectories("C:\Program Files\LanleVel"), New String() {})
             '_______________________________________________________
             Dim dirs3 As String()
             ' On 64-bit Windows both Program Files trees are scanned, since installs may sit in
-            ' either.
+            ' either; a tree that is missing adds no folders.
             If Processor = "x86" Then
                 dirs3 = dirs1
             Else
-                Dim dirs2 = System.IO.Directory.GetDirectories("C:\Program Files (x86)\LanleVel")
+                Dim dirs2 = If(System.IO.Directory.Exists("C:\Program Files (x86)\LanleVel"), System.IO.Directory.GetDirectories("C:\Program Files (x86)\LanleVel"), New String() {})
                 ' VB sizes arrays by upper bound, hence the minus one: 3 and 2 folders give New
                 ' String(4), five slots.
                 dirs3 = New String(dirs1.Length + dirs2.Length - 1) {}
@@ -64,7 +64,7 @@ Public Class cls_ACADPath
                         x64 = "x64"
                     End If
 
-                    If Not IsNothing(regkeylocal) Then
+                    If Not IsNothing(regkeylocal) AndAlso Not IsNothing(regkeyuser) Then
                         ' Default entry is the install folder itself, replaced below by a
                         ' subfolder named for the profile's release.
                         ACAD = instDir.TrimEnd("\")
@@ -97,12 +97,15 @@ Public Class cls_ACADPath
 
                         ' Every profile under the release key gets the same entry.
                         For Each subkey In regkeyuser.GetSubKeyNames()
+                            regkeyuser?.Close()
                             If Processor = "x86" Then
                                 regkeyuser = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry32).OpenSubKey(reglocationusr + "\\" + subkey + "\\General", True)
                             Else
                                 regkeyuser = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64).OpenSubKey(reglocationusr + "\\" + subkey + "\\General", True)
                             End If
-                            Dim currentACAD As String = regkeyuser.GetValue("ACAD")
+                            ' A profile without a General key is skipped, as Detect skips it.
+                            If IsNothing(regkeyuser) Then Continue For
+                            Dim currentACAD As String = regkeyuser.GetValue("ACAD", "")
                             ' Case-insensitive test on the entry plus its semicolon keeps reruns
                             ' from appending it twice.
                             If Not currentACAD.ToUpper.Contains(ACAD.ToUpper + ";") Then
@@ -111,10 +114,11 @@ Public Class cls_ACADPath
                             End If
                         Next
                     End If
-                    ' Either key can be Nothing here; the empty Catch lets the loop carry on.
+                    ' Either key can be Nothing here, and is then passed over; the empty Catch lets the
+                    ' loop carry on.
                     Try
-                        regkeylocal.Close()
-                        regkeyuser.Close()
+                        regkeylocal?.Close()
+                        regkeyuser?.Close()
                     Catch
                     End Try
 sl901:
@@ -138,11 +142,11 @@ sl901:
         Dim ACAD_new13 As String = ModCommon.ReadINI(IniPath, "ProgramFiles2013", "PATH", "")
 
         ' Two levels above PATH, with a leading separator: "C:\X\Suite\R19\Bin" gives
-        ' ";C:\X\Suite\...". An empty PATH makes GetDirectoryName throw, and these lines sit
-        ' outside the Try, so the exception reaches the caller.
-        Dim TrustPath13 As String = ";" & IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(ModCommon.ReadINI(IniPath, "ProgramFiles2013", "PATH", ""))) & "\..."
-        Dim TrustPath15 As String = ";" & IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(ModCommon.ReadINI(IniPath, "ProgramFiles2015", "PATH", ""))) & "\..."
+        ' ";C:\X\Suite\...". An empty PATH makes GetDirectoryName throw, and the Catch below
+        ' reports it.
         Try
+            Dim TrustPath13 As String = ";" & IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(ModCommon.ReadINI(IniPath, "ProgramFiles2013", "PATH", ""))) & "\..."
+            Dim TrustPath15 As String = ";" & IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(ModCommon.ReadINI(IniPath, "ProgramFiles2015", "PATH", ""))) & "\..."
             getreglist()
             For Each Cprof In acadlist
                 Dim reglocation As String = Cprof
@@ -166,7 +170,7 @@ sl901:
                     x64 = "x64"
                 End If
 
-                If Not IsNothing(regkeylocal) Then
+                If Not IsNothing(regkeylocal) AndAlso Not IsNothing(regkeyuser) Then
                     ' Each key names one release, so at most one of these three blocks applies.
                     If (fldr.Contains("R20.")) Then
                         ' On 64-bit Windows an R20 profile gets "PSPlace20x64.arx".
@@ -184,6 +188,8 @@ sl901:
 
 
                     For Each subkey In regkeyuser.GetSubKeyNames()
+                        regkeyuser?.Close()
+                        regkeyuservar?.Close()
                         If Processor = "x86" Then
                             regkeyuser = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry32).OpenSubKey(reglocationusr + "\\" + subkey + "\\General", True)
                             regkeyuservar = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry32).OpenSubKey(reglocationusr + "\\" + subkey + "\\Variables", True)
@@ -191,7 +197,8 @@ sl901:
                             regkeyuser = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64).OpenSubKey(reglocationusr + "\\" + subkey + "\\General", True)
                             regkeyuservar = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry32).OpenSubKey(reglocationusr + "\\" + subkey + "\\Variables", True)
                         End If
-                        Dim currentACAD As String = regkeyuser.GetValue("ACAD")
+                        If IsNothing(regkeyuser) Then Continue For
+                        Dim currentACAD As String = regkeyuser.GetValue("ACAD", "")
                         If Not currentACAD.ToUpper.Contains(ACAD.ToUpper + ";") Then
                             Dim newACAD = currentACAD + ACAD + ";"
                             regkeyuser.SetValue("ACAD", newACAD)
@@ -199,7 +206,7 @@ sl901:
                         ' Trusted locations are only written for these releases; others get the
                         ' search path and loader only.
                         If (fldr.Contains("\\R19.1\\") Or fldr.Contains("\\R19.2\\") Or fldr.Contains("\\R20.0\\")) Then
-                            Dim currentTrusted As String = regkeyuservar.GetValue("TRUSTEDPATHS")
+                            Dim currentTrusted As String = regkeyuservar.GetValue("TRUSTEDPATHS", "")
                             If Not currentTrusted.ToUpper.Contains(TrustPath13.ToUpper) Then
                                 ' currentTrusted is updated before the second test, so both
                                 ' entries are appended when both are absent.
@@ -226,9 +233,10 @@ sl901:
                     regkeyuserPATH.SetValue("LOADER", ACAD + "\" + PSPlaceNAME, RegistryValueKind.String)
                 End If
                 Try
-                    regkeyuserPATH.Close()
-                    regkeylocal.Close()
-                    regkeyuser.Close()
+                    regkeyuserPATH?.Close()
+                    regkeylocal?.Close()
+                    regkeyuser?.Close()
+                    regkeyuservar?.Close()
                 Catch
                 End Try
 
@@ -263,7 +271,7 @@ sl901:
                     regkeylocal = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64).OpenSubKey(fldr)
                     regkeyuser = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64).OpenSubKey(reglocationusr)
                 End If
-                If Not IsNothing(regkeylocal) Then
+                If Not IsNothing(regkeylocal) AndAlso Not IsNothing(regkeyuser) Then
                     For Each subkey In regkeyuser.GetSubKeyNames()
                         If Processor = "x86" Then
                             regkeyuser = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry32).OpenSubKey(reglocationusr + "\\" + subkey + "\\General")

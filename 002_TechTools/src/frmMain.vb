@@ -195,10 +195,11 @@ Public Class frmMain
     ''' </summary>
     Public Function CheckInternet(ByVal url As String, port As Integer) As Boolean
         Try
-            Dim Tcp As New TcpClient
-            Tcp.Connect(url, port)
-            Tcp.Close()
-            Return True
+            Using Tcp As New TcpClient
+                Tcp.Connect(url, port)
+                Tcp.Close()
+                Return True
+            End Using
         Catch ex As Exception
             Return False
         End Try
@@ -499,11 +500,12 @@ Public Class frmMain
 
     Private Sub TabControl1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl1.SelectedIndexChanged
         If TabControl1.SelectedTab Is TabPage4 Then
-            ' Each confirmed visit to this tab rescans the folders and replaces allfiles.
+            ' Each confirmed visit to this tab rescans the folders and replaces allfiles; while a
+            ' scan still runs, that scan fills the table and no second one starts.
             If MsgBox("Are you sure you want to run the data permission checker?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                 ToolStripProgressBar1.Visible = True
                 ToolStripStatusLabel1.Visible = True
-                BackgroundWorker1.RunWorkerAsync()
+                If Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
             Else
                 Return
             End If
@@ -574,6 +576,11 @@ Public Class frmMain
         ToolStripProgressBar1.Visible = False
         ToolStripStatusLabel1.Visible = False
         DataGridView3.Rows.Clear()
+        ' A scan that failed, for example on a missing folder, shows its error, not its partial table.
+        If e.Error IsNot Nothing Then
+            MsgBox(e.Error.ToString)
+            Return
+        End If
         DataGridView3.DataSource = allfiles
         DataGridView3.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
         DataGridView3.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells

@@ -29,7 +29,7 @@ Module modVars
     Public path_bin As String = path_progfiles86 & "\LanleVel\bin"
     Public path_folder86 As String = path_progfiles86 & "\LanleVel"
     Public path_folder As String = path_progfiles & "\LanleVel"
-    Public path_virtstore As String = path_locdata & "\Virtual Store"
+    Public path_virtstore As String = path_locdata & "\VirtualStore"
 
     ''' <summary>
     ''' This one ends in a backslash, so the file names below are appended with none.

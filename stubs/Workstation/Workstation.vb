@@ -33,7 +33,7 @@ Module Workstation
         Next
         Dim programData = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "/LanleVel"
         Directory.CreateDirectory("/LanleVel/ProjectNotify")
-        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Virtual Store")
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\VirtualStore")
         Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Microsoft\Crypto\RSA")
 
         ' The data the pointer files name: one catalog, MfgSupport and symbol files.

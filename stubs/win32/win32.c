@@ -189,13 +189,11 @@ int LookupAccountName(const char *system, const char *account, uint8_t *sid, int
     return 1;
 }
 
-#pragma pack(push, 4)
 typedef struct {
     void *multiple;
     int operation, form, type;
     void *name;
 } TRUSTEE;
-#pragma pack(pop)
 
 void BuildTrusteeWithSid(TRUSTEE *trustee, void *sid)
 {
