@@ -302,16 +302,19 @@ public unsafe class Module1Tests
     }
 
     [Theory]
-    [InlineData(9, 1, 0)]
-    [InlineData(13, 1, 40)]
-    [InlineData(65, 0, 0)]
-    public void PreTranslateMessageSwallowsTabAndTurnsEnterIntoDownInACheckList(int key, int handled, int sent)
+    [InlineData(0x100, 9, 1, 0)]
+    [InlineData(0x100, 13, 1, 40)]
+    [InlineData(0x100, 65, 0, 0)]
+    // A click with Shift and Ctrl held carries 13 in wParam too: it is no key.
+    [InlineData(0x201, 13, 0, 0)]
+    public void PreTranslateMessageSwallowsTabAndTurnsEnterIntoDownInACheckList(int type, int key, int handled, int sent)
     {
         CImportExport* wizard = Wizard();
         int checkList = Handle(ListBox(wizard, 2764));
         Module1.Window.Of(checkList).RuntimeClass = (nint)Module1.bwr();
         Module1.Window.Focus = Module1.Window.Create(checkList, 0).Handle;
         int* message = New<int>(28);
+        message[1] = type;
         message[2] = key;
         Assert.Equal(handled, Module1.ImportExportPreTranslateMessage(wizard, (tagMSG*)message));
         Assert.Equal(sent, Module1.Window.Of(Handle(wizard)).LastKeyDown);

@@ -903,13 +903,13 @@ internal partial class Module1
 
     internal static unsafe int ImportExportPreTranslateMessage(CImportExport* self, tagMSG* pMsg)
     {
-        // Offset 8 of the message is wParam. Key code 9 (Tab) is swallowed when the parent of the
-        // focused window passes the bvn test.
-        if (*(int*)((nint)pMsg + 8) == 9 && bvn((CObject*)btf(GetParent((HWND__*)*(int*)((nint)btf(GetFocus()) + 32))), bwr()) != 0)
+        // Offset 4 of the message is its type and offset 8 is wParam. On a key-down (0x100), key
+        // code 9 (Tab) is swallowed when the parent of the focused window passes the bvn test.
+        if (*(int*)((nint)pMsg + 4) == 0x100 && *(int*)((nint)pMsg + 8) == 9 && bvn((CObject*)btf(GetParent((HWND__*)*(int*)((nint)btf(GetFocus()) + 32))), bwr()) != 0)
         {
             return 1;
         }
-        else if (*(int*)((nint)pMsg + 8) == 13 && bvn((CObject*)btf(GetParent((HWND__*)*(int*)((nint)btf(GetFocus()) + 32))), bwr()) != 0)
+        else if (*(int*)((nint)pMsg + 4) == 0x100 && *(int*)((nint)pMsg + 8) == 13 && bvn((CObject*)btf(GetParent((HWND__*)*(int*)((nint)btf(GetFocus()) + 32))), bwr()) != 0)
         {
             // Key code 13 (Enter) under the same test is replaced by a key-down of 40 (down arrow)
             // sent to the dialog, and then consumed.
