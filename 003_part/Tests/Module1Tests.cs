@@ -51,7 +51,7 @@ public unsafe class Module1Tests
     [Fact]
     public void SafeAllocateChainsNodesAndRefusesSizesThatWrap()
     {
-        var manager = Module1.InitSafeAllocManager(New<ATL._ATL_SAFE_ALLOCA_IMPL.dq>(4));
+        var manager = Module1.InitSafeAllocManager(New<ATL._ATL_SAFE_ALLOCA_IMPL.CAtlSafeAllocBufferManager>(4));
         byte* first = (byte*)Module1.SafeAllocate(manager, 16);
         byte* second = (byte*)Module1.SafeAllocate(manager, 16);
         Assert.Equal((int)(second - 8), *(int*)manager);
@@ -64,7 +64,7 @@ public unsafe class Module1Tests
     [Fact]
     public void TempBuffersStayInlineUpTo128BytesAndGoToTheHeapAbove()
     {
-        var buffer = Module1.InitTempBuffer(New<ATL.du>(132));
+        var buffer = Module1.InitTempBuffer(New<ATL.CTempBuffer>(132));
         Assert.Equal((nint)buffer + 4, (nint)Module1.AllocateTempBuffer(buffer, 128));
         Module1.DestroyTempBuffer(buffer);
 
@@ -129,7 +129,7 @@ public unsafe class Module1Tests
         Assert.Equal((int)block, *(int*)slot);
         Module1.DeleteObjectMemory(block);
 
-        ATL.ea* fixedBuffer = New<ATL.ea>(8);
+        ATL.CFixedBuffer* fixedBuffer = New<ATL.CFixedBuffer>(8);
         *(int*)fixedBuffer = (int)fixedBuffer + 4;
         Module1.DestroyFixedBuffer(fixedBuffer);
         *(int*)fixedBuffer = (int)Module1.malloc(32);
@@ -181,8 +181,8 @@ public unsafe class Module1Tests
     {
         CStringArray* array = New<CStringArray>(20);
         Assert.Equal(0, Module1.AddToStringArray(array, Text("first")));
-        ATL.bo* second = New<ATL.bo>(4);
-        Module1.brl(second, (uint)Text("second"));
+        ATL.CStringT* second = New<ATL.CStringT>(4);
+        Module1.AssignString(second, (uint)Text("second"));
         Assert.Equal(1, Module1.AddToStringArray(array, second));
         Assert.Equal(2, Module1.GetStringArraySize(array));
         Assert.Equal("second", Read((void*)*(int*)Module1.GetStringArrayElement(array, 1)));
@@ -273,7 +273,7 @@ public unsafe class Module1Tests
         Module1.OnStepBack(wizard);
         Assert.Equal(1, *(int*)((nint)wizard + 244));
         Assert.Equal(1, Module1.Window.Of(Handle(wizard)).WizardStep);
-        Assert.True(Module1.ImportExportGetMessageMap(wizard) == Module1.bgc());
+        Assert.True(Module1.ImportExportGetMessageMap(wizard) == Module1.ImportExportGetThisMessageMap());
     }
 
     [Fact]
@@ -311,7 +311,7 @@ public unsafe class Module1Tests
     {
         CImportExport* wizard = Wizard();
         int checkList = Handle(ListBox(wizard, 2764));
-        Module1.Window.Of(checkList).RuntimeClass = (nint)Module1.bwr();
+        Module1.Window.Of(checkList).RuntimeClass = (nint)Module1.GetCheckListBoxClass();
         Module1.Window.Focus = Module1.Window.Create(checkList, 0).Handle;
         int* message = New<int>(28);
         message[1] = type;
@@ -325,14 +325,14 @@ public unsafe class Module1Tests
     {
         CImportExport* wizard = Wizard();
         Assert.Equal(1, Module1.OnReceiveText(wizard, (uint)Text("$\u00A312"), 0));
-        ATL.bo* text = (ATL.bo*)((nint)wizard + 612);
+        ATL.CStringT* text = (ATL.CStringT*)((nint)wizard + 612);
         Module1.TrimLeadingDollar(wizard, text);
         // The ANSI byte of the pound sign (0xA3) stays as it is.
         Assert.Equal(0xA3, *(byte*)*(int*)text);
         Assert.Equal("12", Read((void*)(*(int*)text + 1)));
         Module1.TrimLeadingDollar(wizard, text);
         Assert.Equal(0xA3, *(byte*)*(int*)text);
-        Module1.brj(text);
+        Module1.EmptyString(text);
         Module1.TrimLeadingDollar(wizard, text);
 
         *(int*)((nint)wizard + 3232) = Module1.Window.Create(Handle(wizard), 0).Handle;
@@ -366,7 +366,7 @@ public unsafe class Module1Tests
         void** slot = (void**)Module1.malloc(4);
         Module1.SelectPlatformThunk(slot, (void*)0x100, (void*)0x200);
         Assert.Equal(0x200, *(int*)slot);
-        Assert.Equal(1u, Module1.ajs & 1u);
+        Assert.Equal(1u, Module1.StaticInitFlags & 1u);
     }
 
     [Fact]
@@ -393,7 +393,7 @@ public unsafe class Module1Tests
     public void RegisterExitHandlerRegistersBfu()
     {
         Module1.RegisterExitHandler();
-        Assert.Contains((nint)(delegate*<void>)&Module1.bfu, Module1.ExitHandlers);
+        Assert.Contains((nint)(delegate*<void>)&Module1.ModuleExitHandler, Module1.ExitHandlers);
     }
 
     [Fact]

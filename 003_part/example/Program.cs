@@ -38,8 +38,8 @@ internal static unsafe class Program
         int hr = Module1.CheckedMultiply(&product, 65536, 32768);
         Console.WriteLine("65536 * 32768: hr 0x" + hr.ToString("X8") + ", result left at " + product);
 
-        ATL.bo* price = (ATL.bo*)Module1.malloc(4);
-        Module1.brl(price, (uint)Text("$12"));
+        ATL.CStringT* price = (ATL.CStringT*)Module1.malloc(4);
+        Module1.AssignString(price, (uint)Text("$12"));
         Module1.TrimLeadingDollar(null, price);
         Console.WriteLine("$12 trimmed: " + new string((sbyte*)*(int*)price));
     }

@@ -62,21 +62,21 @@ namespace ATL
     internal struct CFileTimeSpan { }
 
     /// <summary>CString.</summary>
-    internal struct bo { }
+    internal struct CStringT { }
 
     /// <summary>The simple-string base of CString.</summary>
-    internal struct eb { }
+    internal struct CSimpleStringT { }
 
     /// <summary>Temporary buffer: a data pointer followed by 128 inline bytes.</summary>
-    internal struct du { }
+    internal struct CTempBuffer { }
 
     /// <summary>Fixed buffer: a data pointer followed by its inline bytes.</summary>
-    internal struct ea { }
+    internal struct CFixedBuffer { }
 
     namespace _ATL_SAFE_ALLOCA_IMPL
     {
         /// <summary>Safe-alloca manager: the head of a list of nodes it allocated.</summary>
-        internal struct dq
+        internal struct CAtlSafeAllocBufferManager
         {
             internal struct CAtlSafeAllocBufferNode { }
         }
@@ -88,17 +88,17 @@ namespace std
     internal struct logic_error { }
     internal struct runtime_error { }
 
-    /// <summary>The message holder of logic_error and runtime_error.</summary>
-    internal struct de { }
+    /// <summary>std::string, the message holder of logic_error and runtime_error.</summary>
+    internal struct basic_string { }
 }
 
 internal partial class Module1
 {
     /// <summary>Set once by SelectPlatformThunk: running on the Win9x family.</summary>
-    internal static bool aha;
+    internal static bool IsWin9x;
 
-    /// <summary>Init flags; bit 0 marks aha as set.</summary>
-    internal static uint ajs;
+    /// <summary>Init flags; bit 0 marks IsWin9x as set.</summary>
+    internal static uint StaticInitFlags;
 
     /// <summary>The plain operator new: MFC throws rather than return null.</summary>
     internal static unsafe void* @new(uint size)

@@ -4,7 +4,7 @@ internal partial class Module1
     /// This is the placement form: the size is ignored and _Where comes back unchanged, with
     /// nothing allocated.
     /// </summary>
-    internal static unsafe void* @new(uint __unnamed000, void* _Where)
+    internal static unsafe void* @new(uint size, void* _Where)
     {
         return _Where;
     }
@@ -216,30 +216,30 @@ internal partial class Module1
 
     internal static unsafe void SelectPlatformThunk(void** ppThunk, void* pfnWin9x, void* pfnNT)
     {
-        // Bit 0 of ajs marks that aha has been set. If GetVersion throws, the finally block clears
-        // the bit so the next call tries again.
-        if ((ajs & 1u) == 0u)
+        // Bit 0 of StaticInitFlags marks that IsWin9x has been set. If GetVersion throws, the
+        // finally block clears the bit so the next call tries again.
+        if ((StaticInitFlags & 1u) == 0u)
         {
-            ajs = ajs | 1u;
+            StaticInitFlags = StaticInitFlags | 1u;
             bool initialized = false;
             try
             {
                 // GetVersion sets its top bit on Win9x-family systems, so shifting right by 31
                 // isolates that flag.
-                aha = (byte)(GetVersion() >> 31) != 0;
+                IsWin9x = (byte)(GetVersion() >> 31) != 0;
                 initialized = true;
             }
             finally
             {
                 if (!initialized)
                 {
-                    ajs = ajs & 0xFFFFFFFEu;
+                    StaticInitFlags = StaticInitFlags & 0xFFFFFFFEu;
                 }
             }
         }
 
         void* function;
-        if (aha)
+        if (IsWin9x)
         {
             function = pfnWin9x;
         }
@@ -293,16 +293,16 @@ internal partial class Module1
 
     internal static unsafe void ClearStringArray(CStringArray* self)
     {
-        bul(self, 0, -1);
+        SetStringArraySize(self, 0, -1);
     }
 
-    internal static unsafe ATL.bo* GetStringArrayElement(CStringArray* self, int nIndex)
+    internal static unsafe ATL.CStringT* GetStringArrayElement(CStringArray* self, int nIndex)
     {
         // Negative and too-large indexes both throw. Elements are 4-byte slots in the array whose
         // base pointer is at offset 4.
         if (nIndex >= 0 && nIndex < *(int*)((nint)self + 8))
         {
-            return (ATL.bo*)(nIndex * 4 + *(int*)((nint)self + 4));
+            return (ATL.CStringT*)(nIndex * 4 + *(int*)((nint)self + 4));
         }
 
         AfxThrowInvalidArgException();
@@ -314,14 +314,14 @@ internal partial class Module1
         // The returned index is the size before the append, that is, the slot the new element
         // fills.
         int index = *(int*)((nint)self + 8);
-        bum(self, index, newElement);
+        SetStringArrayAtGrow(self, index, newElement);
         return index;
     }
 
-    internal static unsafe int AddToStringArray(CStringArray* self, ATL.bo* newElement)
+    internal static unsafe int AddToStringArray(CStringArray* self, ATL.CStringT* newElement)
     {
         int index = *(int*)((nint)self + 8);
-        bum(self, index, newElement);
+        SetStringArrayAtGrow(self, index, newElement);
         return index;
     }
 
@@ -372,7 +372,7 @@ internal partial class Module1
 
     internal static unsafe CArchive* AssignArchive(CArchive* self, CArchive* arSrc)
     {
-        brj((ATL.bo*)((nint)self + 20));
+        EmptyString((ATL.CStringT*)((nint)self + 20));
         return self;
     }
 
@@ -446,7 +446,7 @@ internal partial class Module1
 
     internal static unsafe CMenu* GetWindowMenu(CWnd* self)
     {
-        return bua(GetMenu((HWND__*)*(int*)((nint)self + 32)));
+        return MenuFromHandle(GetMenu((HWND__*)*(int*)((nint)self + 32)));
     }
 
     internal static unsafe int RedrawWnd(CWnd* self, tagRECT* lpRectUpdate, CRgn* prgnUpdate, uint flags)
@@ -472,7 +472,7 @@ internal partial class Module1
 
     internal static unsafe CWnd* GetFocusWindow()
     {
-        return btf(GetFocus());
+        return WindowFromHandle(GetFocus());
     }
 
     internal static unsafe int IsChildWindow(CWnd* self, CWnd* pWnd)
@@ -493,12 +493,12 @@ internal partial class Module1
 
     internal static unsafe CWnd* GetParentWindow(CWnd* self)
     {
-        return btf(GetParent((HWND__*)*(int*)((nint)self + 32)));
+        return WindowFromHandle(GetParent((HWND__*)*(int*)((nint)self + 32)));
     }
 
     internal static unsafe int ShowMessageBox(CWnd* self, sbyte* lpszText, sbyte* lpszCaption, uint nType)
     {
-        return btk(self, lpszText, lpszCaption, nType);
+        return WindowMessageBox(self, lpszText, lpszCaption, nType);
     }
 
     internal static unsafe void SetWindowFlag(CWnd* self)
@@ -508,37 +508,37 @@ internal partial class Module1
 
     internal static unsafe int OnCreateDefault(CWnd* self, tagCREATESTRUCTA* lpCreateStruct)
     {
-        return btp(self);
+        return CallWindowDefault(self);
     }
 
     internal static unsafe int OnMenuCharDefault(CWnd* self, uint nChar, uint nFlags, CMenu* pMenu)
     {
-        return btp(self);
+        return CallWindowDefault(self);
     }
 
     internal static unsafe int OnHitTestDefault(CWnd* self, CPoint point)
     {
-        return btp(self);
+        return CallWindowDefault(self);
     }
 
     internal static unsafe void OnTimerDefault(CWnd* self, uint nIDEvent)
     {
-        btp(self);
+        CallWindowDefault(self);
     }
 
     internal static unsafe void OnInitMenuPopupDefault(CWnd* self, CMenu* pPopupMenu, uint nIndex, int bSysMenu)
     {
-        btp(self);
+        CallWindowDefault(self);
     }
 
     internal static unsafe void OnEnterMenuLoopDefault(CWnd* self, int bIsTrackPopupMenu)
     {
-        btp(self);
+        CallWindowDefault(self);
     }
 
     internal static unsafe void OnExitMenuLoopDefault(CWnd* self, int bIsTrackPopupMenu)
     {
-        btp(self);
+        CallWindowDefault(self);
     }
 
     internal static unsafe void DoDataExchangeDefault(CWnd* self, CDataExchange* pDX)
@@ -559,7 +559,7 @@ internal partial class Module1
     {
         // The template id is truncated to 16 bits and passed as an integer resource name, not a
         // string.
-        return bcy(self, (sbyte*)(ushort)nIDTemplate, pParentWnd);
+        return CreateDialogFromTemplate(self, (sbyte*)(ushort)nIDTemplate, pParentWnd);
     }
 
     internal static unsafe int GetButtonCheck(CButton* self)
@@ -629,12 +629,12 @@ internal partial class Module1
 
     internal static unsafe void DestroyCheckListBox(CCheckListBox* self)
     {
-        btz((CListBox*)self);
+        DestroyListBox((CListBox*)self);
     }
 
-    internal static unsafe ATL.bo* GetDocumentPathName(CDocument* self)
+    internal static unsafe ATL.CStringT* GetDocumentPathName(CDocument* self)
     {
-        return (ATL.bo*)((nint)self + 32);
+        return (ATL.CStringT*)((nint)self + 32);
     }
 
     internal static unsafe HICON__* LoadAppCursor(CWinApp* self, uint nIDResource)
@@ -652,7 +652,7 @@ internal partial class Module1
 
     internal static unsafe void DestroyDispatchDriver(COleDispatchDriver* self)
     {
-        bsz(self);
+        ReleaseDispatchDriver(self);
     }
 
     internal static unsafe int GetListItemCount(CListCtrl* self)
@@ -662,7 +662,7 @@ internal partial class Module1
 
     internal static unsafe int InsertListItem(CListCtrl* self, int nItem, sbyte* lpszItem)
     {
-        return bee(self, 1u, nItem, lpszItem, 0u, 0u, 0, 0);
+        return InsertListItemWithMask(self, 1u, nItem, lpszItem, 0u, 0u, 0, 0);
     }
 
     internal static unsafe int DeleteAllListItems(CListCtrl* self)
@@ -757,12 +757,12 @@ internal partial class Module1
 
     internal static unsafe sbyte* GetLogicErrorMessage(std.logic_error* self)
     {
-        return bsb((std.de*)((nint)self + 12));
+        return GetBasicStringText((std.basic_string*)((nint)self + 12));
     }
 
     internal static unsafe sbyte* GetRuntimeErrorMessage(std.runtime_error* self)
     {
-        return bsb((std.de*)((nint)self + 12));
+        return GetBasicStringText((std.basic_string*)((nint)self + 12));
     }
 
     internal static unsafe CProjectSpecDoc* GetViewDocument(CProjectSpecView* self)
@@ -772,44 +772,44 @@ internal partial class Module1
 
     internal static unsafe _Application* CopyApplication(_Application* self, _Application* dispatchSrc)
     {
-        bsy((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
+        CopyDispatchDriver((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
         return self;
     }
 
     internal static unsafe _Worksheet* CopyWorksheet(_Worksheet* self, _Worksheet* dispatchSrc)
     {
-        bsy((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
+        CopyDispatchDriver((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
         return self;
     }
 
     internal static unsafe _Workbook* CopyWorkbook(_Workbook* self, _Workbook* dispatchSrc)
     {
-        bsy((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
+        CopyDispatchDriver((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
         return self;
     }
 
     internal static unsafe Workbooks* CopyWorkbooks(Workbooks* self, Workbooks* dispatchSrc)
     {
-        bsy((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
+        CopyDispatchDriver((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
         return self;
     }
 
     internal static unsafe Worksheets* CopyWorksheets(Worksheets* self, Worksheets* dispatchSrc)
     {
-        bsy((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
+        CopyDispatchDriver((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
         return self;
     }
 
     internal static unsafe Range* CopyRange(Range* self, Range* dispatchSrc)
     {
-        bsy((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
+        CopyDispatchDriver((COleDispatchDriver*)self, (COleDispatchDriver*)dispatchSrc);
         return self;
     }
 
     internal static unsafe void RegisterExitHandler()
     {
-        // bfu is registered to run when the managed module shuts down.
-        _atexit_m((delegate*<void>)(&bfu));
+        // ModuleExitHandler is registered to run when the managed module shuts down.
+        _atexit_m((delegate*<void>)(&ModuleExitHandler));
     }
 
     internal static unsafe void ImportExportDoDataExchange(CImportExport* self, CDataExchange* pDX)
@@ -845,32 +845,32 @@ internal partial class Module1
         DDX_Control(pDX, 1607, (CWnd*)((nint)self + 3108));
         // IDs 1609 and 1633 are bound twice, once to a control member and once to a value member.
         // pDX decides the direction of the transfer.
-        DDX_Text(pDX, 1609, (ATL.bo*)((nint)self + 3192));
+        DDX_Text(pDX, 1609, (ATL.CStringT*)((nint)self + 3192));
         DDX_Check(pDX, 1633, (int*)((nint)self + 3196));
         DDX_Control(pDX, 1893, (CWnd*)((nint)self + 3200));
     }
 
     internal static unsafe AFX_MSGMAP* ImportExportGetMessageMap(CImportExport* self)
     {
-        return bgc();
+        return ImportExportGetThisMessageMap();
     }
 
     internal static unsafe void OnStepNext(CImportExport* self)
     {
         *(int*)((nint)self + 244) = *(int*)((nint)self + 244) + 1;
-        bgh(self);
+        ShowImportExportStep(self);
     }
 
     internal static unsafe void OnStepNextAlternate(CImportExport* self)
     {
         *(int*)((nint)self + 244) = *(int*)((nint)self + 244) + 1;
-        bgh(self);
+        ShowImportExportStep(self);
     }
 
     internal static unsafe void OnStepBack(CImportExport* self)
     {
         *(int*)((nint)self + 244) = *(int*)((nint)self + 244) + -1;
-        bgh(self);
+        ShowImportExportStep(self);
     }
 
     internal static unsafe void ResetImportExportSelection(CImportExport* self)
@@ -888,7 +888,7 @@ internal partial class Module1
             do
             {
                 // Each item is unchecked and its item data reset to 0.
-                bxj((CCheckListBox*)checkList, index, 0);
+                SetCheckListCheck((CCheckListBox*)checkList, index, 0);
                 SendMessageA((HWND__*)*(int*)((nint)self + 2796), 0x19Au, (uint)index, 0);
                 index = index + 1;
                 listHandle = (HWND__*)*(int*)((nint)self + 2796);
@@ -904,12 +904,12 @@ internal partial class Module1
     internal static unsafe int ImportExportPreTranslateMessage(CImportExport* self, tagMSG* pMsg)
     {
         // Offset 4 of the message is its type and offset 8 is wParam. On a key-down (0x100), key
-        // code 9 (Tab) is swallowed when the parent of the focused window passes the bvn test.
-        if (*(int*)((nint)pMsg + 4) == 0x100 && *(int*)((nint)pMsg + 8) == 9 && bvn((CObject*)btf(GetParent((HWND__*)*(int*)((nint)btf(GetFocus()) + 32))), bwr()) != 0)
+        // code 9 (Tab) is swallowed when the parent of the focused window is a check list box.
+        if (*(int*)((nint)pMsg + 4) == 0x100 && *(int*)((nint)pMsg + 8) == 9 && IsKindOf((CObject*)WindowFromHandle(GetParent((HWND__*)*(int*)((nint)WindowFromHandle(GetFocus()) + 32))), GetCheckListBoxClass()) != 0)
         {
             return 1;
         }
-        else if (*(int*)((nint)pMsg + 4) == 0x100 && *(int*)((nint)pMsg + 8) == 13 && bvn((CObject*)btf(GetParent((HWND__*)*(int*)((nint)btf(GetFocus()) + 32))), bwr()) != 0)
+        else if (*(int*)((nint)pMsg + 4) == 0x100 && *(int*)((nint)pMsg + 8) == 13 && IsKindOf((CObject*)WindowFromHandle(GetParent((HWND__*)*(int*)((nint)WindowFromHandle(GetFocus()) + 32))), GetCheckListBoxClass()) != 0)
         {
             // Key code 13 (Enter) under the same test is replaced by a key-down of 40 (down arrow)
             // sent to the dialog, and then consumed.
@@ -919,13 +919,13 @@ internal partial class Module1
         else
         {
             // Every other message goes through the normal dialog pre-translation.
-            return bux((CDialog*)self, pMsg);
+            return DialogPreTranslateMessage((CDialog*)self, pMsg);
         }
     }
 
     internal static unsafe int OnReceiveText(CImportExport* self, uint wParam, int lParam)
     {
-        brl((ATL.bo*)((nint)self + 612), wParam);
+        AssignString((ATL.CStringT*)((nint)self + 612), wParam);
         // The message is always reported as handled.
         return 1;
     }
@@ -944,24 +944,24 @@ internal partial class Module1
         }
     }
 
-    internal static unsafe void TrimLeadingDollar(CImportExport* self, ATL.bo* stringValue)
+    internal static unsafe void TrimLeadingDollar(CImportExport* self, ATL.CStringT* stringValue)
     {
-        // 36 is '$'. The first character is read only after bri returns false.
-        if (!bri((ATL.eb*)stringValue) && brg((ATL.eb*)stringValue, 0) == 36)
+        // 36 is '$'. The first character is read only after IsStringEmpty returns false.
+        if (!IsStringEmpty((ATL.CSimpleStringT*)stringValue) && GetStringAt((ATL.CSimpleStringT*)stringValue, 0) == 36)
         {
-            bru(stringValue, (sbyte)36);
+            TrimStringLeft(stringValue, (sbyte)36);
         }
     }
 
-    internal static unsafe ATL._ATL_SAFE_ALLOCA_IMPL.dq* InitSafeAllocManager(ATL._ATL_SAFE_ALLOCA_IMPL.dq* self)
+    internal static unsafe ATL._ATL_SAFE_ALLOCA_IMPL.CAtlSafeAllocBufferManager* InitSafeAllocManager(ATL._ATL_SAFE_ALLOCA_IMPL.CAtlSafeAllocBufferManager* self)
     {
         *(int*)self = 0;
         return self;
     }
 
-    internal static unsafe void* SafeAllocate(ATL._ATL_SAFE_ALLOCA_IMPL.dq* self, uint nRequestedSize)
+    internal static unsafe void* SafeAllocate(ATL._ATL_SAFE_ALLOCA_IMPL.CAtlSafeAllocBufferManager* self, uint nRequestedSize)
     {
-        ATL._ATL_SAFE_ALLOCA_IMPL.dq.CAtlSafeAllocBufferNode* node;
+        ATL._ATL_SAFE_ALLOCA_IMPL.CAtlSafeAllocBufferManager.CAtlSafeAllocBufferNode* node;
         uint totalSize = default;
         // This checks for room before adding the 8-byte node header, so the sum cannot wrap. A
         // request of 0xFFFFFFF7 gives 0xFFFFFFFF; anything larger throws instead.
@@ -974,7 +974,7 @@ internal partial class Module1
             ThrowHResult(-2147024809);
         }
 
-        node = (ATL._ATL_SAFE_ALLOCA_IMPL.dq.CAtlSafeAllocBufferNode*)malloc(totalSize);
+        node = (ATL._ATL_SAFE_ALLOCA_IMPL.CAtlSafeAllocBufferManager.CAtlSafeAllocBufferNode*)malloc(totalSize);
         if (node == null)
         {
             return null;
@@ -987,28 +987,28 @@ internal partial class Module1
         return (void*)((nint)node + 8);
     }
 
-    internal static unsafe ATL.du* InitTempBuffer(ATL.du* self)
+    internal static unsafe ATL.CTempBuffer* InitTempBuffer(ATL.CTempBuffer* self)
     {
         *(int*)self = 0;
         return self;
     }
 
-    internal static unsafe void DestroyTempBuffer(ATL.du* self)
+    internal static unsafe void DestroyTempBuffer(ATL.CTempBuffer* self)
     {
         // Storage is released only when the data pointer no longer points at the inline area at
         // self+4.
         if (*(int*)self != (nint)self + 4)
         {
-            bij(self);
+            FreeTempBufferHeap(self);
         }
     }
 
-    internal static unsafe sbyte* GetTempBufferData(ATL.du* self)
+    internal static unsafe sbyte* GetTempBufferData(ATL.CTempBuffer* self)
     {
         return (sbyte*)*(int*)self;
     }
 
-    internal static unsafe sbyte* AllocateTempBuffer(ATL.du* self, uint nElements)
+    internal static unsafe sbyte* AllocateTempBuffer(ATL.CTempBuffer* self, uint nElements)
     {
         uint size = default;
         ulong requested = nElements;
@@ -1022,10 +1022,10 @@ internal partial class Module1
         }
 
         // Requests of up to 128 bytes use the inline storage at self+4. Only larger ones go
-        // through biq.
+        // through AllocateTempBufferHeap.
         if (size > 128u)
         {
-            biq(self, size);
+            AllocateTempBufferHeap(self, size);
         }
         else
         {
@@ -1035,7 +1035,7 @@ internal partial class Module1
         return (sbyte*)*(int*)self;
     }
 
-    internal static unsafe void DestroyFixedBuffer(ATL.ea* self)
+    internal static unsafe void DestroyFixedBuffer(ATL.CFixedBuffer* self)
     {
         sbyte* data = (sbyte*)*(int*)self;
         // Inline storage at self+4 is part of the object and must not be passed to free. Only a
@@ -1046,7 +1046,7 @@ internal partial class Module1
         }
     }
 
-    internal static unsafe sbyte* GetFixedBufferData(ATL.ea* self)
+    internal static unsafe sbyte* GetFixedBufferData(ATL.CFixedBuffer* self)
     {
         return (sbyte*)*(int*)self;
     }

@@ -1,6 +1,6 @@
-// Stand-in for the MFC and ATL library functions, and the compiled members under short names, that
-// Module1 calls (MFC is not here). Objects are read at the offsets Module1 uses: a window's handle
-// at 32, a CMenu's at 4; a CString (bo) is one int pointing at ANSI text, 0 when empty.
+// Stand-in for the MFC and ATL library functions and members that Module1 calls (MFC is not here).
+// Objects are read at the offsets Module1 uses: a window's handle at 32, a CMenu's at 4; a CString
+// (CStringT) is one int pointing at ANSI text, 0 when empty.
 // ANSI text keeps its bytes: each byte is one character (Latin-1) both ways.
 using System;
 using System.Collections.Generic;
@@ -83,7 +83,7 @@ internal unsafe partial class Module1
     }
 
     /// <summary>The exit handler: nothing of the program's is held here to release.</summary>
-    internal static void bfu()
+    internal static void ModuleExitHandler()
     {
     }
 
@@ -109,7 +109,7 @@ internal unsafe partial class Module1
         }
     }
 
-    internal static unsafe void DDX_Text(CDataExchange* pDX, int nIDC, ATL.bo* value)
+    internal static unsafe void DDX_Text(CDataExchange* pDX, int nIDC, ATL.CStringT* value)
     {
         Window item = DialogItem(pDX, nIDC);
         if (SaveAndValidate(pDX))
@@ -118,7 +118,7 @@ internal unsafe partial class Module1
         }
         else
         {
-            item.Text = GetString((ATL.eb*)value);
+            item.Text = GetString((ATL.CSimpleStringT*)value);
         }
     }
 
@@ -135,7 +135,7 @@ internal unsafe partial class Module1
         }
     }
 
-    private static unsafe string GetString(ATL.eb* value)
+    private static unsafe string GetString(ATL.CSimpleStringT* value)
     {
         return *(int*)value == 0 ? "" : AnsiString((sbyte*)*(int*)value);
     }
@@ -151,9 +151,9 @@ internal unsafe partial class Module1
         return new string(text, 0, length, Ansi);
     }
 
-    private static unsafe void SetString(ATL.bo* value, string text)
+    private static unsafe void SetString(ATL.CStringT* value, string text)
     {
-        brj(value);
+        EmptyString(value);
         if (text.Length > 0)
         {
             byte[] bytes = Ansi.GetBytes(text);
@@ -165,26 +165,26 @@ internal unsafe partial class Module1
     }
 
     /// <summary>CString Empty.</summary>
-    internal static unsafe void brj(ATL.bo* value)
+    internal static unsafe void EmptyString(ATL.CStringT* value)
     {
         free((void*)*(int*)value);
         *(int*)value = 0;
     }
 
     /// <summary>CString assignment from text.</summary>
-    internal static unsafe void brl(ATL.bo* value, uint lpsz)
+    internal static unsafe void AssignString(ATL.CStringT* value, uint lpsz)
     {
         SetString(value, lpsz == 0 ? "" : AnsiString((sbyte*)lpsz));
     }
 
     /// <summary>CString IsEmpty.</summary>
-    internal static unsafe bool bri(ATL.eb* value)
+    internal static unsafe bool IsStringEmpty(ATL.CSimpleStringT* value)
     {
         return GetString(value).Length == 0;
     }
 
     /// <summary>CString GetAt; an index outside the string is an invalid argument.</summary>
-    internal static unsafe sbyte brg(ATL.eb* value, int iChar)
+    internal static unsafe sbyte GetStringAt(ATL.CSimpleStringT* value, int iChar)
     {
         if (iChar < 0 || iChar >= GetString(value).Length)
         {
@@ -195,21 +195,21 @@ internal unsafe partial class Module1
     }
 
     /// <summary>CString TrimLeft(char).</summary>
-    internal static unsafe ATL.bo* bru(ATL.bo* value, sbyte chTarget)
+    internal static unsafe ATL.CStringT* TrimStringLeft(ATL.CStringT* value, sbyte chTarget)
     {
-        SetString(value, GetString((ATL.eb*)value).TrimStart((char)(byte)chTarget));
+        SetString(value, GetString((ATL.CSimpleStringT*)value).TrimStart((char)(byte)chTarget));
         return value;
     }
 
     /// <summary>CStringArray SetSize: m_pData at 4, m_nSize at 8, m_nMaxSize at 12.</summary>
-    internal static unsafe void bul(CStringArray* self, int nNewSize, int nGrowBy)
+    internal static unsafe void SetStringArraySize(CStringArray* self, int nNewSize, int nGrowBy)
     {
         int* data = (int*)*(int*)((nint)self + 4);
         int size = *(int*)((nint)self + 8);
         int max = *(int*)((nint)self + 12);
         for (int i = nNewSize; i < size; i++)
         {
-            brj((ATL.bo*)&data[i]);
+            EmptyString((ATL.CStringT*)&data[i]);
         }
 
         if (nNewSize == 0)
@@ -244,19 +244,19 @@ internal unsafe partial class Module1
     }
 
     /// <summary>CStringArray SetAtGrow.</summary>
-    internal static unsafe void bum(CStringArray* self, int nIndex, sbyte* newElement)
+    internal static unsafe void SetStringArrayAtGrow(CStringArray* self, int nIndex, sbyte* newElement)
     {
         if (nIndex >= *(int*)((nint)self + 8))
         {
-            bul(self, nIndex + 1, -1);
+            SetStringArraySize(self, nIndex + 1, -1);
         }
 
-        brl((ATL.bo*)(*(int*)((nint)self + 4) + nIndex * 4), (uint)newElement);
+        AssignString((ATL.CStringT*)(*(int*)((nint)self + 4) + nIndex * 4), (uint)newElement);
     }
 
-    internal static unsafe void bum(CStringArray* self, int nIndex, ATL.bo* newElement)
+    internal static unsafe void SetStringArrayAtGrow(CStringArray* self, int nIndex, ATL.CStringT* newElement)
     {
-        bum(self, nIndex, (sbyte*)*(int*)newElement);
+        SetStringArrayAtGrow(self, nIndex, (sbyte*)*(int*)newElement);
     }
 
     /// <summary>The object kept for a handle, made with the handle at the offset when first asked for.</summary>
@@ -273,19 +273,19 @@ internal unsafe partial class Module1
     }
 
     /// <summary>CMenu FromHandle.</summary>
-    internal static unsafe CMenu* bua(HMENU__* hMenu)
+    internal static unsafe CMenu* MenuFromHandle(HMENU__* hMenu)
     {
         return hMenu == null ? null : (CMenu*)FromHandle(menuObjects, (int)hMenu, 8, 4);
     }
 
     /// <summary>CWnd FromHandle: the attached object, else a temporary one.</summary>
-    internal static unsafe CWnd* btf(HWND__* hWnd)
+    internal static unsafe CWnd* WindowFromHandle(HWND__* hWnd)
     {
         return hWnd == null ? null : (CWnd*)FromHandle(windowObjects, (int)hWnd, 40, 32);
     }
 
     /// <summary>MessageBox: no one answers here, so the first button of the style is taken.</summary>
-    internal static unsafe int btk(CWnd* self, sbyte* lpszText, sbyte* lpszCaption, uint nType)
+    internal static unsafe int WindowMessageBox(CWnd* self, sbyte* lpszText, sbyte* lpszCaption, uint nType)
     {
         LastMessageBox = new string(lpszText);
         int[] firstButton = { 1, 1, 3, 6, 6, 4, 2 };
@@ -293,13 +293,13 @@ internal unsafe partial class Module1
     }
 
     /// <summary>CWnd Default: no window procedure runs here, so the default answer is 0.</summary>
-    internal static unsafe int btp(CWnd* self)
+    internal static unsafe int CallWindowDefault(CWnd* self)
     {
         return 0;
     }
 
     /// <summary>CDialog Create: the modeless dialog gets its window, a child of the parent's.</summary>
-    internal static unsafe int bcy(CDialog* self, sbyte* lpszTemplateName, CWnd* pParentWnd)
+    internal static unsafe int CreateDialogFromTemplate(CDialog* self, sbyte* lpszTemplateName, CWnd* pParentWnd)
     {
         Window dialog = Window.Create(pParentWnd == null ? 0 : *(int*)((nint)pParentWnd + 32), 0);
         *(int*)((nint)self + 32) = dialog.Handle;
@@ -308,7 +308,7 @@ internal unsafe partial class Module1
     }
 
     /// <summary>CListBox destructor: the window goes with it.</summary>
-    internal static unsafe void btz(CListBox* self)
+    internal static unsafe void DestroyListBox(CListBox* self)
     {
         int handle = *(int*)((nint)self + 32);
         if (handle != 0)
@@ -320,7 +320,7 @@ internal unsafe partial class Module1
     }
 
     /// <summary>COleDispatchDriver ReleaseDispatch: m_lpDispatch at 0, m_bAutoRelease at 4.</summary>
-    internal static unsafe void bsz(COleDispatchDriver* self)
+    internal static unsafe void ReleaseDispatchDriver(COleDispatchDriver* self)
     {
         int dispatch = *(int*)self;
         if (dispatch != 0 && *(int*)((nint)self + 4) != 0 && DispatchReferences.ContainsKey(dispatch))
@@ -332,7 +332,7 @@ internal unsafe partial class Module1
     }
 
     /// <summary>COleDispatchDriver copy: shares the dispatch pointer and adds a reference.</summary>
-    internal static unsafe void bsy(COleDispatchDriver* self, COleDispatchDriver* dispatchSrc)
+    internal static unsafe void CopyDispatchDriver(COleDispatchDriver* self, COleDispatchDriver* dispatchSrc)
     {
         int dispatch = *(int*)dispatchSrc;
         *(int*)self = dispatch;
@@ -346,7 +346,7 @@ internal unsafe partial class Module1
     }
 
     /// <summary>CListCtrl InsertItem: sends LVM_INSERTITEMA with an LVITEMA.</summary>
-    internal static unsafe int bee(CListCtrl* self, uint nMask, int nItem, sbyte* lpszItem, uint nState, uint nStateMask, int nImage, int lParam)
+    internal static unsafe int InsertListItemWithMask(CListCtrl* self, uint nMask, int nItem, sbyte* lpszItem, uint nState, uint nStateMask, int nImage, int lParam)
     {
         int* item = (int*)malloc(40);
         item[0] = (int)nMask;
@@ -363,13 +363,13 @@ internal unsafe partial class Module1
     }
 
     /// <summary>The message of a std exception: a std::string, inline up to 15 chars, else a pointer.</summary>
-    internal static unsafe sbyte* bsb(std.de* self)
+    internal static unsafe sbyte* GetBasicStringText(std.basic_string* self)
     {
         return *(uint*)((nint)self + 20) >= 16u ? (sbyte*)*(int*)self : (sbyte*)self;
     }
 
     /// <summary>The Import/Export dialog's message map: no base map and an empty entry list.</summary>
-    internal static unsafe AFX_MSGMAP* bgc()
+    internal static unsafe AFX_MSGMAP* ImportExportGetThisMessageMap()
     {
         if (importExportMessageMap == null)
         {
@@ -381,13 +381,13 @@ internal unsafe partial class Module1
     }
 
     /// <summary>Shows the wizard step held at offset 244 in the dialog.</summary>
-    internal static unsafe void bgh(CImportExport* self)
+    internal static unsafe void ShowImportExportStep(CImportExport* self)
     {
         Window.Of(*(int*)((nint)self + 32)).WizardStep = *(int*)((nint)self + 244);
     }
 
     /// <summary>CCheckListBox SetCheck.</summary>
-    internal static unsafe void bxj(CCheckListBox* self, int nIndex, int nCheck)
+    internal static unsafe void SetCheckListCheck(CCheckListBox* self, int nIndex, int nCheck)
     {
         List<Item> items = Window.Of(*(int*)((nint)self + 32)).Items;
         if (nIndex >= 0 && nIndex < items.Count)
@@ -397,7 +397,7 @@ internal unsafe partial class Module1
     }
 
     /// <summary>The runtime class that the Tab and Enter handling tests for: a check list box.</summary>
-    internal static unsafe void* bwr()
+    internal static unsafe void* GetCheckListBoxClass()
     {
         if (checkListBoxClass == null)
         {
@@ -408,19 +408,19 @@ internal unsafe partial class Module1
     }
 
     /// <summary>CObject IsKindOf, read from the window's recorded class.</summary>
-    internal static unsafe int bvn(CObject* self, void* pClass)
+    internal static unsafe int IsKindOf(CObject* self, void* pClass)
     {
         return self != null && Window.Of(*(int*)((nint)self + 32)).RuntimeClass == (nint)pClass ? 1 : 0;
     }
 
     /// <summary>CDialog PreTranslateMessage: no dialog manager runs here, so nothing is translated.</summary>
-    internal static unsafe int bux(CDialog* self, tagMSG* pMsg)
+    internal static unsafe int DialogPreTranslateMessage(CDialog* self, tagMSG* pMsg)
     {
         return 0;
     }
 
     /// <summary>CTempBuffer heap storage.</summary>
-    internal static unsafe void biq(ATL.du* self, uint size)
+    internal static unsafe void AllocateTempBufferHeap(ATL.CTempBuffer* self, uint size)
     {
         void* data = malloc(size);
         if (data == null)
@@ -431,7 +431,7 @@ internal unsafe partial class Module1
         *(int*)self = (int)data;
     }
 
-    internal static unsafe void bij(ATL.du* self)
+    internal static unsafe void FreeTempBufferHeap(ATL.CTempBuffer* self)
     {
         free((void*)*(int*)self);
     }
