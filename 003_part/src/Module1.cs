@@ -736,9 +736,9 @@ internal partial class Module1
 
     internal static unsafe uint AddRefBstrData(_bstr_t.Data_t* self)
     {
-        _bstr_t.Data_t* refCount = (_bstr_t.Data_t*)((nint)self + 8);
-        InterlockedIncrement((int*)refCount);
-        return (uint)(*(int*)refCount);
+        int* refCount = (int*)((nint)self + 8);
+        InterlockedIncrement(refCount);
+        return (uint)*refCount;
     }
 
     internal static unsafe _variant_t* CopyVariantT(_variant_t* self, _variant_t* varSrc)
@@ -869,7 +869,7 @@ internal partial class Module1
 
     internal static unsafe void OnStepBack(CImportExport* self)
     {
-        *(int*)((nint)self + 244) = *(int*)((nint)self + 244) + -1;
+        *(int*)((nint)self + 244) = *(int*)((nint)self + 244) - 1;
         ShowImportExportStep(self);
     }
 
@@ -884,11 +884,11 @@ internal partial class Module1
         // pass, so an empty list is skipped cleanly.
         if (0 < SendMessageA(listHandle, 0x18Bu, 0u, 0))
         {
-            CImportExport* checkList = (CImportExport*)((nint)self + 2764);
+            CCheckListBox* checkList = (CCheckListBox*)((nint)self + 2764);
             do
             {
                 // Each item is unchecked and its item data reset to 0.
-                SetCheckListCheck((CCheckListBox*)checkList, index, 0);
+                SetCheckListCheck(checkList, index, 0);
                 SendMessageA((HWND__*)*(int*)((nint)self + 2796), 0x19Au, (uint)index, 0);
                 index = index + 1;
                 listHandle = (HWND__*)*(int*)((nint)self + 2796);
