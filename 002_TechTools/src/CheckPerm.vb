@@ -178,8 +178,7 @@ Public Class CheckPerm
             ' trustee to use.
             If lSuccess = False Then
                 lLastError = System.Runtime.InteropServices.Marshal.GetLastWin32Error
-                Dim newFirebirdException As New System.Exception(New System.ComponentModel.Win32Exception(lLastError).Message)
-                Throw newFirebirdException
+                Throw New System.Exception(New System.ComponentModel.Win32Exception(lLastError).Message)
             End If
 
             ' The trustee holds pSID rather than a copy of it, so both allocations must live until
@@ -264,8 +263,7 @@ Public Class CheckPerm
             _ErrorNum = lRetn
             ' The error code is the return value; this API does not report it through
             ' GetLastError.
-            Dim newFirebirdException As New System.ComponentModel.Win32Exception(_ErrorNum)
-            _ErrorMsg = newFirebirdException.Message
+            _ErrorMsg = New System.ComponentModel.Win32Exception(_ErrorNum).Message
             Return False
         End If
 

@@ -46,7 +46,7 @@ Public Class cls_ACADPath
                         ' Support folders of the suite are never added as paths themselves; the
                         ' jump moves on to the next profile for this folder.
                         If (instDir.Contains(subpath)) Then
-                            GoTo sl901
+                            GoTo NextProfile
                         End If
                     Next
                     Dim reglocation As String = Cprof
@@ -121,7 +121,7 @@ Public Class cls_ACADPath
                         regkeyuser?.Close()
                     Catch
                     End Try
-sl901:
+NextProfile:
                 Next
             Next
             Return 0

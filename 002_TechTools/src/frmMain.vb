@@ -124,7 +124,7 @@ Public Class frmMain
 
     Public mycodes As DataTable
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This lets BackgroundWorker1_DoWork set ToolStripProgressBar1.Value from the worker
         ' thread without Windows Forms throwing its cross-thread exception. The setting is shared
         ' and applies to every control in the process.
@@ -308,7 +308,7 @@ Public Class frmMain
         End Try
     End Function
 
-    Private Sub chkSpecDebug_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSpecDebug.CheckStateChanged
+    Private Sub chkSpecDebug_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSpecDebug.CheckStateChanged
         If chkSpecDebug.CheckState = CheckState.Checked Then
             ' Machine-level variables are stored in the machine registry, so writing them needs
             ' administrator rights. Programs already running keep their old environment. Nothing
@@ -319,7 +319,7 @@ Public Class frmMain
         End If
     End Sub
 
-    Private Sub chkPMAccessDebug_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkPMAccessDebug.CheckStateChanged
+    Private Sub chkPMAccessDebug_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkPMAccessDebug.CheckStateChanged
         If chkPMAccessDebug.CheckState = CheckState.Checked Then
             Environment.SetEnvironmentVariable("PMACCESS_DEBUG_MODE", "1", EnvironmentVariableTarget.Machine)
         Else
@@ -327,7 +327,7 @@ Public Class frmMain
         End If
     End Sub
 
-    Private Sub chkCatReaderDebug_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCatReaderDebug.CheckStateChanged
+    Private Sub chkCatReaderDebug_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCatReaderDebug.CheckStateChanged
         If chkCatReaderDebug.CheckState = CheckState.Checked Then
             Environment.SetEnvironmentVariable("CATALOGREADER_DEBUG_MODE", "1", EnvironmentVariableTarget.Machine)
         Else
@@ -467,10 +467,7 @@ Public Class frmMain
         Return isWriteAccess
     End Function
 
-    ''' <summary>
-    ''' This handler is wired to CellDoubleClick.
-    ''' </summary>
-    Private Sub DataGridView2_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView2.CellDoubleClick
+    Private Sub DataGridView2_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView2.CellDoubleClick
         Try
             Dim tablename As String = CStr(DataGridView2.SelectedRows(0).Cells(0).Value)
             ' Process.Start opens the path through its shell association, so a folder opens in
@@ -651,34 +648,31 @@ Public Class frmMain
         End If
     End Sub
 
-    ''' <summary>
-    ''' This runs on a double-click, not on a text change, and opens the path shown in the box.
-    ''' </summary>
-    Private Sub txtCats_TextChanged(sender As Object, e As EventArgs) Handles txtCats.MouseDoubleClick
+    Private Sub txtCats_MouseDoubleClick(sender As Object, e As EventArgs) Handles txtCats.MouseDoubleClick
         OpenFile(txtCats.Text)
     End Sub
 
-    Private Sub txtSymCats_TextChanged(sender As Object, e As EventArgs) Handles txtSymCats.MouseDoubleClick
+    Private Sub txtSymCats_MouseDoubleClick(sender As Object, e As EventArgs) Handles txtSymCats.MouseDoubleClick
         OpenFile(txtSymCats.Text)
     End Sub
 
-    Private Sub txtSyms_TextChanged(sender As Object, e As EventArgs) Handles txtSyms.MouseDoubleClick
+    Private Sub txtSyms_MouseDoubleClick(sender As Object, e As EventArgs) Handles txtSyms.MouseDoubleClick
         OpenFile(txtSyms.Text)
     End Sub
 
-    Private Sub txtMFGSupport_TextChanged(sender As Object, e As EventArgs) Handles txtMFGSupport.MouseDoubleClick
+    Private Sub txtMFGSupport_MouseDoubleClick(sender As Object, e As EventArgs) Handles txtMFGSupport.MouseDoubleClick
         OpenFile(txtMFGSupport.Text)
     End Sub
 
-    Private Sub txtR20_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtR20.MouseDoubleClick
+    Private Sub txtR20_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtR20.MouseDoubleClick
         OpenFile(txtR20.Text)
     End Sub
 
-    Private Sub txtR19_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtR19.MouseDoubleClick
+    Private Sub txtR19_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtR19.MouseDoubleClick
         OpenFile(txtR19.Text)
     End Sub
 
-    Private Sub txtR18_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtR18.MouseDoubleClick
+    Private Sub txtR18_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtR18.MouseDoubleClick
         OpenFile(txtR18.Text)
     End Sub
 
