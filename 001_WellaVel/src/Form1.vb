@@ -22,10 +22,7 @@ Public Class Form1
             Dim responseFromServer As String = reader.ReadToEnd
             reader.Close()
             response.Close()
-            Dim inputString As String = responseFromServer
-            Dim inputStrings() As String = Nothing
-            Dim single_char As Char = ","c
-            inputStrings = inputString.Split(single_char)
+            Dim inputStrings() As String = responseFromServer.Split(","c)
             progname = inputStrings(0)
             progfile = inputStrings(3)
             Me.Text = "Downloading " & progname
@@ -86,11 +83,11 @@ Public Class Form1
         Dim TotalBytes As Double
         Dim percentage As Double
         Try
-            BytesIn = Double.Parse(e.BytesReceived.ToString)
-            TotalBytes = Double.Parse(e.TotalBytesToReceive.ToString)
+            BytesIn = e.BytesReceived
+            TotalBytes = e.TotalBytesToReceive
             percentage = BytesIn / TotalBytes * 100
 
-            Me.ProgressBar1.Value = Int32.Parse(Math.Truncate(percentage).ToString())
+            Me.ProgressBar1.Value = CInt(Math.Truncate(percentage))
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
 
